@@ -24,12 +24,11 @@ Public Class Form1Tests
         Return True
     End Function
 
-    Private Function ShowForm(ByVal devices As String) As USBToRFUARTDemo.Form1
+    Private Sub ShowForm(ByVal devices As String)
         Environment.SetEnvironmentVariable("SIUSBXP_DEVICES", devices)
         form = New USBToRFUARTDemo.Form1()
         form.Show()
-        Return form
-    End Function
+    End Sub
 
     Private Shared Function PrivateField(ByVal target As USBToRFUARTDemo.Form1, ByVal name As String) As Object
         Return GetType(USBToRFUARTDemo.Form1).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target)
