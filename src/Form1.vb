@@ -9,6 +9,7 @@ Public Class Form1
     Dim g_ReceiveThread As Threading.Thread
     Dim g_ExitFlag As Boolean = False
     Dim evtRecvStart As New Threading.ManualResetEvent(False)
+    Dim g_DeviceLock As New Object
 
     Dim iAccBytesSent As Integer = 0
     Dim iAccBytesRcvd As Integer = 0
@@ -78,12 +79,14 @@ Public Class Form1
             Timer1.Stop()
             g_DeviceOpened = False
             ' The receive thread blocks at WaitOne on its next pass instead of polling a closed
-            ' handle.
+            ' handle, and g_DeviceLock waits for a call it is making now.
             evtRecvStart.Reset()
-            If (g_DeviceHandle <> 0) Then
-                SiUSBXp.SI_Close(g_DeviceHandle)
-                g_DeviceHandle = 0
-            End If
+            SyncLock g_DeviceLock
+                If (g_DeviceHandle <> 0) Then
+                    SiUSBXp.SI_Close(g_DeviceHandle)
+                    g_DeviceHandle = 0
+                End If
+            End SyncLock
             btOpen.Text = "Open Device"
             lblOpen.ImageIndex = 0
         End If
@@ -105,13 +108,13 @@ Public Class Form1
         g_ReceiveThread.Start()
     End Sub
 
-    Private Function WriteToDevice(ByVal arrayBuff() As Byte, ByVal Length As Integer)
+    Private Function WriteToDevice(ByVal arrayBuff() As Byte, ByVal Offset As Integer, ByVal Length As Integer)
 
         Dim RealTransLen As Integer = 0
 
         SiUSBXp.SI_SetTimeouts(500, 500)
 
-        SiUSBXp.SI_Write(g_DeviceHandle, arrayBuff(0), Length, RealTransLen, 0)
+        SiUSBXp.SI_Write(g_DeviceHandle, arrayBuff(Offset), Length, RealTransLen, 0)
 
         Return RealTransLen
     End Function
@@ -130,7 +133,7 @@ Public Class Form1
 
         ' The loop ends when the total reaches Length or a write reports 0 or fewer bytes.
         Do While (SentTotalLen < Length)
-            RealTransLen = WriteToDevice(SendByteBuff, Length)
+            RealTransLen = WriteToDevice(SendByteBuff, SentTotalLen, Length - SentTotalLen)
             SentTotalLen = SentTotalLen + RealTransLen
 
             iAccBytesSent = iAccBytesSent + RealTransLen
@@ -195,6 +198,7 @@ Public Class Form1
 
         Dim wTotalLen, wRealRecvLen As Integer
         Dim iOverrun As Integer
+        Dim iRetCode As Integer
 
         While (Not g_ExitFlag)
 
@@ -208,7 +212,9 @@ Public Class Form1
 
                 wTotalLen = 0
 
-                SiUSBXp.SI_CheckRXQueue(g_DeviceHandle, wTotalLen, iOverrun)
+                SyncLock g_DeviceLock
+                    SiUSBXp.SI_CheckRXQueue(g_DeviceHandle, wTotalLen, iOverrun)
+                End SyncLock
 
                 If (wTotalLen > 0) Then
 
@@ -219,7 +225,11 @@ Public Class Form1
 
                     SiUSBXp.SI_SetTimeouts(500, 500)
 
-                    If (SiUSBXp.SI_Read(g_DeviceHandle, arrayRecvBuffer(0), wTotalLen, wRealRecvLen, 0) = SiUSBXp.SI_SUCCESS) Then
+                    SyncLock g_DeviceLock
+                        iRetCode = SiUSBXp.SI_Read(g_DeviceHandle, arrayRecvBuffer(0), wTotalLen, wRealRecvLen, 0)
+                    End SyncLock
+
+                    If (iRetCode = SiUSBXp.SI_SUCCESS) Then
                         If (wRealRecvLen > 0) Then
                             DisplayRecvText(arrayRecvBuffer, wRealRecvLen)
                         End If

@@ -49,6 +49,7 @@ Public Class Form1Tests
             form.Close()
         End If
         form = Nothing
+        Environment.SetEnvironmentVariable("SIUSBXP_WRITE_LIMIT", Nothing)
     End Sub
 
     <Test>
@@ -107,6 +108,12 @@ Public Class Form1Tests
         Assert.IsTrue(WaitFor(Function() form.tbRecv.Text = "hello" & vbCrLf), form.tbRecv.Text)
         Assert.AreEqual("S: 7", form.tsslSend.Text)
         Assert.AreEqual("R: 7", form.tsslRecv.Text)
+
+        ' A device that takes 3 bytes a write gets the rest of the text, not its start again.
+        Environment.SetEnvironmentVariable("SIUSBXP_WRITE_LIMIT", "3")
+        form.btSend.PerformClick()
+        Assert.IsTrue(WaitFor(Function() form.tbRecv.Text = "hello" & vbCrLf & "hello" & vbCrLf), form.tbRecv.Text)
+        Assert.AreEqual("S: 14", form.tsslSend.Text)
     End Sub
 
     <Test>

@@ -6,7 +6,8 @@
  * The attached devices come from the environment variable SIUSBXP_DEVICES, a comma-separated
  * list of VID:PID pairs in hex ("2156:C002" is the RF-UART module); none when it is unset.
  * Every device is a loopback: what is written to it is queued and read back, as if the far end
- * of the radio link echoed it.
+ * of the radio link echoed it. When SIUSBXP_WRITE_LIMIT holds a number, a write takes at most
+ * that many bytes, as a slow link does when the write timeout ends first.
  */
 #include <pthread.h>
 #include <stdio.h>
@@ -113,10 +114,13 @@ int SI_Close(int handle)
 int SI_Write(int handle, const unsigned char *buffer, int bytesToWrite, int *bytesWritten, int overlapped)
 {
     int result = SI_INVALID_HANDLE;
+    const char *limit = getenv("SIUSBXP_WRITE_LIMIT");
 
     *bytesWritten = 0;
     if (bytesToWrite < 0 || bytesToWrite > SI_MAX_WRITE_SIZE)
         return SI_INVALID_REQUEST_LENGTH;
+    if (limit && atoi(limit) > 0 && bytesToWrite > atoi(limit))
+        bytesToWrite = atoi(limit);
     pthread_mutex_lock(&lock);
     Device *device = OpenedDevice(handle);
     if (device) {
