@@ -114,13 +114,14 @@ int SI_Close(int handle)
 int SI_Write(int handle, const unsigned char *buffer, int bytesToWrite, int *bytesWritten, int overlapped)
 {
     int result = SI_INVALID_HANDLE;
-    const char *limit = getenv("SIUSBXP_WRITE_LIMIT");
+    const char *limitText = getenv("SIUSBXP_WRITE_LIMIT");
+    int limit = limitText ? atoi(limitText) : 0;
 
     *bytesWritten = 0;
     if (bytesToWrite < 0 || bytesToWrite > SI_MAX_WRITE_SIZE)
         return SI_INVALID_REQUEST_LENGTH;
-    if (limit && atoi(limit) > 0 && bytesToWrite > atoi(limit))
-        bytesToWrite = atoi(limit);
+    if (limit > 0 && bytesToWrite > limit)
+        bytesToWrite = limit;
     pthread_mutex_lock(&lock);
     Device *device = OpenedDevice(handle);
     if (device) {
