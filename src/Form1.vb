@@ -152,10 +152,10 @@ Public Class Form1
         evtRecvStart.Set()
 
         ' The receive thread gets 1000 ms to stop by itself before it is aborted.
-        Dim dwCurrTime As Long = My.Computer.Clock.TickCount + 1000
+        Dim dwDeadline As Long = My.Computer.Clock.TickCount + 1000
 
         While (g_ReceiveThread.ThreadState <> System.Threading.ThreadState.Stopped)
-            If (My.Computer.Clock.TickCount >= dwCurrTime) Then
+            If (My.Computer.Clock.TickCount >= dwDeadline) Then
                 g_ReceiveThread.Abort()
             End If
             ' DoEvents keeps the UI thread pumping, so a pending Invoke from the receive thread
