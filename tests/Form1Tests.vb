@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of the main window, run through Form1 under an X display with the USBXpress stand-in
+''' What the main window does, run through Form1 under an X display with the USBXpress stand-in
 ''' (stubs/SiUSBXp) loaded; SIUSBXP_DEVICES says which devices are attached.
 ''' </summary>
 <TestFixture>
